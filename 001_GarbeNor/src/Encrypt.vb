@@ -31,7 +31,7 @@ Public Class Encrypt
         Dim i As Integer
         Dim strHash As String = ""
         For i = 0 To 15
-            strHash += Hex(byteHash(i)).ToLower
+            strHash += byteHash(i).ToString("x2")
         Next
         Return strHash
     End Function

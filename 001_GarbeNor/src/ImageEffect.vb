@@ -16,12 +16,14 @@ Public Class ImageEffect
         ' Works on a copy, so orgData is left unchanged.
         Dim resultBitmap As Bitmap = New Bitmap(orgData)
         Dim resultGra As Graphics = Graphics.FromImage(resultBitmap)
+        ' The copy is drawn onto itself: replace its pixels rather than blend over them.
+        resultGra.CompositingMode = Drawing2D.CompositingMode.SourceCopy
         Dim imgAttr As New ImageAttributes
         Dim ptsArray As Single()() = New Single(4)() {}
         ' Each output channel gets the same weighted sum of red, green and blue, so every pixel
         ' turns grey. Pure red (255,0,0) becomes about 76 in all three channels.
         ptsArray(0) = New Single(4) {0.299, 0.299, 0.299, 0, 0}
-        ptsArray(1) = New Single(4) {0.299, 0.299, 0.299, 0, 0}
+        ptsArray(1) = New Single(4) {0.587, 0.587, 0.587, 0, 0}
         ptsArray(2) = New Single(4) {0.114, 0.114, 0.114, 0, 0}
         ' Alpha passes through unchanged.
         ptsArray(3) = New Single(4) {0, 0, 0, 1, 0}
