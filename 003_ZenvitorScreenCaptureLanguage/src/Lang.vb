@@ -314,7 +314,7 @@ Public Class Lang
 
             ' Inside this method Lang is the parameter, not the class. The argument is used
             ' verbatim as the base file name, so "German" gives "<LanguageDirectory>\German.xml".
-            Dim filPath As String = String.Format("{0}\{1}.xml", LanguageInfo.LanguageDirectory, Lang)
+            Dim filPath As String = System.IO.Path.Combine(LanguageInfo.LanguageDirectory, Lang & ".xml")
             ' A missing file is not an error, and every string stays as it is.
             If System.IO.File.Exists(filPath) Then
                 Dim doc As New XmlDocument

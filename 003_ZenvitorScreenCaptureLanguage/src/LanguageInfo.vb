@@ -10,7 +10,7 @@ Public Class LanguageInfo
 
     Public Shared ReadOnly Property LanguageDirectory As String
         Get
-            Return System.Windows.Forms.Application.StartupPath & "\Lang"
+            Return Path.Combine(System.Windows.Forms.Application.StartupPath, "Lang")
         End Get
     End Property
 
@@ -51,7 +51,7 @@ Public Class LanguageInfo
                         ' The flag is the same base name with .png, e.g. Lang\German.xml pairs
                         ' with Lang\German.png, and ImageFullName keeps this path even when no
                         ' such file exists.
-                        Dim imageFullPath As String = String.Format("{0}\{1}.png", LanguageDirectory, Path.GetFileNameWithoutExtension(filePath))
+                        Dim imageFullPath As String = Path.Combine(LanguageDirectory, Path.GetFileNameWithoutExtension(filePath) & ".png")
                         If File.Exists(imageFullPath) Then
                             img = Image.FromFile(imageFullPath)
                         End If
